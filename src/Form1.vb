@@ -52,9 +52,9 @@ Public Class Form1
 
         ' サーバーから送られたデータを受信する
         Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-        ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+        Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
         ' 受信したデータを文字列に変換
-        Dim resMsg As String = Encoding.Default.GetString(resBytes)
+        Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
         If resMsg <> "" Then
             txtInfo.Text = txtInfo.Text + vbCrLf + resMsg
@@ -64,7 +64,7 @@ Public Class Form1
                 txtPort.Text = GetXml(resMsg, "portnumber")
                 txtDir.Text = GetXml(resMsg, "dir")
                 ' A status of 1 means running; any other value is shown as stopped.
-                If GetXml(resMsg, "status") = 1 Then
+                If Val(GetXml(resMsg, "status")) = 1 Then
                     lblStatus.Text = "開始しています"
                 Else
                     lblStatus.Text = "停止しています"
@@ -118,9 +118,9 @@ Public Class Form1
 
             ' サーバーから送られたデータを受信する
             Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-            ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+            Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
             ' 受信したデータを文字列に変換
-            Dim resMsg As String = Encoding.Default.GetString(resBytes)
+            Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
             If resMsg <> "" Then
                 txtInfo.Text = txtInfo.Text + vbCrLf + resMsg
@@ -150,9 +150,9 @@ Public Class Form1
 
             ' サーバーから送られたデータを受信する
             Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-            ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+            Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
             ' 受信したデータを文字列に変換
-            Dim resMsg As String = Encoding.Default.GetString(resBytes)
+            Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
             If resMsg <> "" Then
                 txtInfo.Text = txtInfo.Text + vbCrLf + resMsg
@@ -185,9 +185,9 @@ Public Class Form1
 
             ' サーバーから送られたデータを受信する
             Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-            ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+            Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
             ' 受信したデータを文字列に変換
-            Dim resMsg As String = Encoding.Default.GetString(resBytes)
+            Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
             If resMsg <> "" Then
                 txtInfo.Text = txtInfo.Text + vbCrLf + resMsg

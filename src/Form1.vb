@@ -33,13 +33,13 @@ Public Class Form1
 
     Private Sub btnConnect_Click(ByVal sender As System.Object, _
                                  ByVal e As System.EventArgs) Handles btnConnect.Click
-        Dim tNDW As New TcpClient()
+        Dim client As New TcpClient()
 
         ' 制御サーバーに接続する
-        tNDW.Connect(txtHost.Text, ConPortNumber)
+        client.Connect(txtHost.Text, ConPortNumber)
 
         ' NetworkStreamを取得する
-        Dim ns As NetworkStream = tNDW.GetStream()
+        Dim ns As NetworkStream = client.GetStream()
 
         '送信するメッセージ
         Dim strMsg As String = "system_message /getinfo/"
@@ -51,8 +51,8 @@ Public Class Form1
         ns.Write(sendBytes, 0, sendBytes.Length)
 
         ' サーバーから送られたデータを受信する
-        Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-        Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+        Dim resBytes As Byte() = New Byte(client.ReceiveBufferSize) {}
+        Dim resSize As Integer = ns.Read(resBytes, 0, client.ReceiveBufferSize)
         ' 受信したデータを文字列に変換
         Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
@@ -73,7 +73,7 @@ Public Class Form1
         End If
 
         ' 閉じる
-        tNDW.Close()
+        client.Close()
 
         ' ホスト名をXMLに書き込み
         WriteXML("hostname", txtHost.Text)
@@ -92,10 +92,10 @@ Public Class Form1
             Exit Sub
         End If
 
-        Dim tNDW As New TcpClient()
+        Dim client As New TcpClient()
 
         ' 制御サーバーに接続する
-        tNDW.Connect(txtHost.Text, ConPortNumber)
+        client.Connect(txtHost.Text, ConPortNumber)
 
         ' xml形式に変換
         Dim sXMLString As String = "<?xml version=""1.0""?><webserver>"
@@ -105,7 +105,7 @@ Public Class Form1
         sXMLString += "</webserver>"
 
         ' NetworkStreamを取得する
-        Dim ns As NetworkStream = tNDW.GetStream()
+        Dim ns As NetworkStream = client.GetStream()
 
         '送信するメッセージ
         Dim strMsg As String = "system_message /send/" + sXMLString
@@ -117,8 +117,8 @@ Public Class Form1
             ns.Write(sendBytes, 0, sendBytes.Length)
 
             ' サーバーから送られたデータを受信する
-            Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-            Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+            Dim resBytes As Byte() = New Byte(client.ReceiveBufferSize) {}
+            Dim resSize As Integer = ns.Read(resBytes, 0, client.ReceiveBufferSize)
             ' 受信したデータを文字列に変換
             Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
@@ -126,18 +126,18 @@ Public Class Form1
                 txtInfo.Text = txtInfo.Text + vbCrLf + resMsg
             End If
             ' 閉じる
-            tNDW.Close()
+            client.Close()
         End If
     End Sub
 
     Private Sub btnStart_Click(ByVal sender As System.Object, _
                                ByVal e As System.EventArgs) Handles btnStart.Click
-        Dim tNDW As New TcpClient()
+        Dim client As New TcpClient()
         ' 制御サーバーに接続する
-        tNDW.Connect(txtHost.Text, ConPortNumber)
+        client.Connect(txtHost.Text, ConPortNumber)
 
         ' NetworkStreamを取得する
-        Dim ns As NetworkStream = tNDW.GetStream()
+        Dim ns As NetworkStream = client.GetStream()
 
         '送信するメッセージ
         Dim strMsg As String = "system_message /start/"
@@ -149,8 +149,8 @@ Public Class Form1
             ns.Write(sendBytes, 0, sendBytes.Length)
 
             ' サーバーから送られたデータを受信する
-            Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-            Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+            Dim resBytes As Byte() = New Byte(client.ReceiveBufferSize) {}
+            Dim resSize As Integer = ns.Read(resBytes, 0, client.ReceiveBufferSize)
             ' 受信したデータを文字列に変換
             Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
@@ -158,7 +158,7 @@ Public Class Form1
                 txtInfo.Text = txtInfo.Text + vbCrLf + resMsg
             End If
             ' 閉じる
-            tNDW.Close()
+            client.Close()
 
             ' The label is updated once the command is written, whatever the reply says.
             lblStatus.Text = "開始しています"
@@ -167,12 +167,12 @@ Public Class Form1
 
     Private Sub btnStop_Click(ByVal sender As System.Object, _
                               ByVal e As System.EventArgs) Handles btnStop.Click
-        Dim tNDW As New TcpClient()
+        Dim client As New TcpClient()
         ' 制御サーバーに接続する
-        tNDW.Connect(txtHost.Text, ConPortNumber)
+        client.Connect(txtHost.Text, ConPortNumber)
 
         ' NetworkStreamを取得する
-        Dim ns As NetworkStream = tNDW.GetStream()
+        Dim ns As NetworkStream = client.GetStream()
 
         '送信するメッセージ
         Dim strMsg As String = "system_message /stop/"
@@ -184,8 +184,8 @@ Public Class Form1
             ns.Write(sendBytes, 0, sendBytes.Length)
 
             ' サーバーから送られたデータを受信する
-            Dim resBytes As Byte() = New Byte(tNDW.ReceiveBufferSize) {}
-            Dim resSize As Integer = ns.Read(resBytes, 0, tNDW.ReceiveBufferSize)
+            Dim resBytes As Byte() = New Byte(client.ReceiveBufferSize) {}
+            Dim resSize As Integer = ns.Read(resBytes, 0, client.ReceiveBufferSize)
             ' 受信したデータを文字列に変換
             Dim resMsg As String = Encoding.Default.GetString(resBytes, 0, resSize)
 
@@ -193,7 +193,7 @@ Public Class Form1
                 txtInfo.Text = txtInfo.Text + vbCrLf + resMsg
             End If
             ' 閉じる
-            tNDW.Close()
+            client.Close()
 
             lblStatus.Text = "停止しています"
         End If
